@@ -1,0 +1,5 @@
+''' <summary>
+''' Declares no members, so nothing can be read from it yet.
+''' </summary>
+Public Class ErrorsEn
+End Class
