@@ -208,7 +208,7 @@ Partial Public Class ReqLicense
         'ReqLicense
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 15)
-        Me.ClientSize = New System.Drawing.Size(520, 270)
+        Me.ClientSize = New System.Drawing.Size(520, 315)
         Me.Controls.Add(Me.grpImportLicense)
         Me.Controls.Add(Me.grpInput)
         Me.Controls.Add(Me.txtSerial)

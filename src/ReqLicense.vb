@@ -355,6 +355,7 @@ Partial Public Class ReqLicense
     End Sub
 
     Private Sub ReqLicense_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        PrepareHelp()
         ' get starting size for the form
         meWidthMin = Me.Size.Width
         meHeightMin = Me.Size.Height
