@@ -2,7 +2,7 @@ Imports System.Security.Cryptography
 Imports PelnoNix.BaseRegLicense
 
 ''' <summary>
-''' The rules that requests and imports rest on: the serial number and the request text.
+''' The rules that requests and imports rest on: the serial number, the request text, decryption.
 ''' </summary>
 Public Class LicenseGeneratorTests
 
@@ -47,6 +47,22 @@ Public Class LicenseGeneratorTests
                      {read.FirstName, read.LastName, read.Company, read.SerialNumber, read.Product, read.EndLicenseFileName, read.LicenseKeyXML})
         Assert.Equal(expected, read.LicenseID)
         Assert.False(read.LicenseValid("", False))
+    End Sub
+
+    <Fact>
+    Public Sub DecryptionNeedsTheStoredKeyPairAndTheSameHash()
+        Dim cspParams As New CspParameters(1, Nothing, "Tests.Decryption")
+        cspParams.KeyNumber = 1
+        cspParams.Flags = CspProviderFlags.UseMachineKeyStore
+        Dim publicKey As String = New RSACryptoServiceProvider(cspParams).ToXmlString(False)
+        Dim file As String = Path.GetTempFileName()
+        Dim reader As LicenseGenerator = Generator(file)
+        Assert.ThrowsAny(Of CryptographicException)(Sub() reader.SetKeyFromStore("Tests.NoSuchContainer"))
+        reader.SetKeyFromStore("Tests.Decryption")
+
+        ImportTests.WriteLicenseFile(file, "<License>Привет</License>", publicKey, "hash")
+        Assert.Equal("<License>Привет</License>", reader.GetLicenseFromFileDecrypted("hash", False))
+        Assert.ThrowsAny(Of CryptographicException)(Function() reader.GetLicenseFromFileDecrypted("other hash", False))
     End Sub
 
 End Class

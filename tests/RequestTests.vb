@@ -39,6 +39,7 @@ Public Class RequestTests
     <Fact>
     Public Sub SendWhenTheMailFailsShowsThePathAndStaysOpen()
         Using dialog As New Dialog
+            ' An outbox inside a file can't be written
             Environment.SetEnvironmentVariable("BORLASRETAIL_OUTBOX", Path.Combine(dialog.Log, "outbox"))
             File.WriteAllText(dialog.Log, "")
             dialog.Fill("Ann", "Lee", "ACME")
