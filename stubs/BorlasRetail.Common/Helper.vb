@@ -7,10 +7,7 @@ Namespace Helper
         ''' Replaces each character that Windows forbids in a file name with "_".
         ''' </summary>
         Public Shared Function SafeFileName(ByVal name As String) As String
-            For Each c As Char In "\/:*?""<>|"
-                name = name.Replace(c, "_"c)
-            Next
-            Return New String(name.Select(Function(c) If(Char.IsControl(c), "_"c, c)).ToArray())
+            Return New String(name.Select(Function(c) If(Char.IsControl(c) OrElse "\/:*?""<>|".Contains(c), "_"c, c)).ToArray())
         End Function
 
     End Class
