@@ -193,9 +193,9 @@ Partial Public Class ReqLicense
             Me.Generator = New LicenseGenerator(licenseFile, Me.LicensedObject.KeyFilePath, Me.LicensedObject.RegKeyPath, enmRegHive.HKEY_LOCAL_MACHINE)
             With Me.Generator
 
-                Dim o2 As New BorlasRetail.Common.Api.Helper
+                Dim apiHelper As New BorlasRetail.Common.Api.Helper
                 Dim CommonAppDataPath As String = BorlasRetail.Common.IO.FilesAndDir.GetEnvironmentInfo("ALLUSERSPROFILE", "")
-                Dim sltMachineKeyInfo As String
+                Dim machineKeysFolder As String
                 Dim aryMachineKeyFiles As New ArrayList
 
                 ' This is the same container name used when the request was created, so the key
@@ -205,12 +205,12 @@ Partial Public Class ReqLicense
 
                 Dim oWMI As New BorlasRetail.Common.WMI()
                 Dim sAccountName As String = oWMI.Win32_AccountSID()
-                Dim flg As Boolean
+                Dim isGranted As Boolean
                 ' With no account SID, the key file permissions are left as they are and the
                 ' import still goes on.
                 If sAccountName <> "" Then
-                    sltMachineKeyInfo = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\Microsoft\Crypto\RSA\MachineKeys"
-                    BorlasRetail.Common.IO.FilesAndDir.GetFilesListByFilter(sltMachineKeyInfo, aryMachineKeyFiles, BorlasRetail.Common.IO.FilesAndDir.IsRecursion.No, ".", "", "", True)
+                    machineKeysFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\Microsoft\Crypto\RSA\MachineKeys"
+                    BorlasRetail.Common.IO.FilesAndDir.GetFilesListByFilter(machineKeysFolder, aryMachineKeyFiles, BorlasRetail.Common.IO.FilesAndDir.IsRecursion.No, ".", "", "", True)
                     Dim i As Integer
                     Dim s As String
                     ' Only the first key file whose text contains the container name gets the
@@ -221,17 +221,17 @@ Partial Public Class ReqLicense
                         ' Files that cannot be read are skipped.
                         If s Is Nothing Then Continue For
                         If s.IndexOf("LanvaVel Solutions." & Me.LicensedObject.Product & "." & Me.LicensedObject.ID.ToString) > 0 Then
-                            flg = BorlasRetail.Common.Security.AccessControl.AddFileSecurity(aryMachineKeyFiles(i), sAccountName, System.Security.AccessControl.FileSystemRights.ReadAndExecute, System.Security.AccessControl.AccessControlType.Allow)
-                            If flg = False Then
+                            isGranted = BorlasRetail.Common.Security.AccessControl.AddFileSecurity(aryMachineKeyFiles(i), sAccountName, System.Security.AccessControl.FileSystemRights.ReadAndExecute, System.Security.AccessControl.AccessControlType.Allow)
+                            If isGranted = False Then
                                 Exit For
                             End If
                             BorlasRetail.Common.Logger.Wrapper.ShowError("Container permissions was init for " & sAccountName, Constants.MessageType.Information, False, False, True)
                             Exit For
                         End If
                     Next
-                    ' flg is False if no file matched or if the grant failed. Either way this is
+                    ' isGranted is False if no file matched or if the grant failed. Either way this is
                     ' only logged and the import continues.
-                    If flg = False Then
+                    If isGranted = False Then
                         BorlasRetail.Common.Logger.Wrapper.ShowError("Container permissions was not init for " & sAccountName, Constants.MessageType.Information, False, False, True)
                     End If
                 Else
