@@ -163,9 +163,6 @@ Partial Public Class ReqLicense
         ofd.Title = Me.Strings.OfdTitle
         ofd.Filter = Me.Strings.OfdFilter
 
-        Dim licenseStream As System.IO.StreamReader = Nothing
-
-
         Try
             ofd.FileName = ""
             If ofd.ShowDialog = DialogResult.OK Then
@@ -175,9 +172,6 @@ Partial Public Class ReqLicense
             BorlasRetail.Common.Logger.Wrapper.ShowError("Import of license failed!  " & ex.Message, Constants.MessageType.Fatal, True, False, True)
         Finally
             Cursor.Current = Cursors.Default
-            If Not (licenseStream Is Nothing) Then
-                licenseStream.Close()
-            End If
         End Try
     End Sub
 
