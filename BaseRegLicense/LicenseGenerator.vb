@@ -76,7 +76,7 @@ Public Class LicenseGenerator
     ''' </summary>
     Public Sub SetKeyFromStore(ByVal container As String)
         Dim cspParams As New CspParameters(1, Nothing, container)
-        cspParams.KeyNumber = 1
+        cspParams.KeyNumber = KeyNumber.Exchange
         cspParams.Flags = CspProviderFlags.UseMachineKeyStore Or CspProviderFlags.UseExistingKey
         keyPair = New RSACryptoServiceProvider(cspParams)
     End Sub

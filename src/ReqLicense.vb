@@ -109,11 +109,10 @@ Partial Public Class ReqLicense
                 ' This container name must match the one built in Import. If they differ, Import
                 ' cannot find the key this request advertises.
                 Dim cryptoContainerName As String = "LanvaVel Solutions." & Me.LicensedObject.Product & "." & Me.LicensedObject.ID.ToString
-                ' Provider type 1 is PROV_RSA_FULL and KeyNumber 1 is AT_KEYEXCHANGE. Because the
-                ' key is in the machine store, creating or opening it can fail without admin
-                ' rights.
+                ' Provider type 1 is PROV_RSA_FULL. Because the key is in the machine store,
+                ' creating or opening it can fail without admin rights.
                 Dim cspParams As New System.Security.Cryptography.CspParameters(1, Nothing, cryptoContainerName)
-                cspParams.KeyNumber = 1
+                cspParams.KeyNumber = System.Security.Cryptography.KeyNumber.Exchange
                 cspParams.Flags = System.Security.Cryptography.CspProviderFlags.UseMachineKeyStore
                 Try
                     objCrypto = New System.Security.Cryptography.RSACryptoServiceProvider(cspParams)

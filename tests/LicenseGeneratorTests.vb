@@ -52,7 +52,7 @@ Public Class LicenseGeneratorTests
     <Fact>
     Public Sub DecryptionNeedsTheStoredKeyPairAndTheSameHash()
         Dim cspParams As New CspParameters(1, Nothing, "Tests.Decryption")
-        cspParams.KeyNumber = 1
+        cspParams.KeyNumber = KeyNumber.Exchange
         cspParams.Flags = CspProviderFlags.UseMachineKeyStore
         Dim publicKey As String = New RSACryptoServiceProvider(cspParams).ToXmlString(False)
         Dim file As String = Path.GetTempFileName()

@@ -19,7 +19,7 @@ Public Class RequestTests
                          {request.<FirstName>.Value, request.<LastName>.Value, request.<Company>.Value, request.<SerialNumber>.Value, request.<Product>.Value, request.<LicenseID>.Value, request.<EndLicenseFileName>.Value})
             Assert.NotEmpty(request.<SerialNumber>.Value)
             Dim cspParams As New CspParameters(1, Nothing, "LanvaVel Solutions.Demo Product." & dialog.Product.ID.ToString())
-            cspParams.KeyNumber = 1
+            cspParams.KeyNumber = KeyNumber.Exchange
             cspParams.Flags = CspProviderFlags.UseMachineKeyStore Or CspProviderFlags.UseExistingKey
             Dim publicKey As String = New RSACryptoServiceProvider(cspParams).ToXmlString(False)
             Assert.Equal(publicKey, request.<LicenseKeyXML>.Value)
