@@ -187,7 +187,6 @@ Partial Public Class ReqLicense
             With Me.Generator
 
                 Dim apiHelper As New BorlasRetail.Common.Api.Helper
-                Dim CommonAppDataPath As String = BorlasRetail.Common.IO.FilesAndDir.GetEnvironmentInfo("ALLUSERSPROFILE", "")
                 Dim machineKeysFolder As String
                 Dim aryMachineKeyFiles As New ArrayList
 
